@@ -98,9 +98,9 @@ Namespace ASP
             ctrl.ID = "divToolHead"
             CType(ctrl, IAttributeAccessor).SetAttribute("style", "height: 22px; margin-top: 8px; box-shadow: 1px 1px 1px 0px #d6d2d2;")
             Dim parser As IParserAccessor = ctrl
-            ' The div's static content is the resource range at offset 0 with length 817, and the
-            ' render method continues from offset 817.
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 817, True))
+            ' The div's static content is the resource range at offset 0 with length 214, and the
+            ' render method continues from offset 214.
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 214, True))
             Return ctrl
         End Function
 
@@ -127,7 +127,7 @@ Namespace ASP
         End Sub
 
         Private Sub __Render__control1(ByVal __w As HtmlTextWriter, ByVal parameterContainer As Control)
-            Me.WriteUTF8ResourceString(__w, 817, 2025, True)
+            Me.WriteUTF8ResourceString(__w, 214, 1146, True)
             ' Query values are written inside quoted script literals, so they go through
             ' JavaScriptStringEncode.
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("Pt_No")))
@@ -135,19 +135,19 @@ Namespace ASP
             ' literal for its value.
             __w.Write("' + ""&DoCode="" + '")
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("DoCode")))
-            Me.WriteUTF8ResourceString(__w, 2842, 2789, True)
+            Me.WriteUTF8ResourceString(__w, 1360, 88, True)
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("Pt_No")))
             __w.Write("' + ""&DoCode="" + '")
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("DoCode")))
-            Me.WriteUTF8ResourceString(__w, 5631, 1751, True)
+            Me.WriteUTF8ResourceString(__w, 1448, 38, True)
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("CModule")))
-            Me.WriteUTF8ResourceString(__w, 7382, 2654, True)
+            Me.WriteUTF8ResourceString(__w, 1486, 70, True)
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("Pt_No")))
             __w.Write("' + ""&DoCode="" + '")
             __w.Write(HttpUtility.JavaScriptStringEncode(Me.Request("DoCode")))
-            Me.WriteUTF8ResourceString(__w, 10036, 7581, True)
+            Me.WriteUTF8ResourceString(__w, 1556, 1629, True)
             parameterContainer.Controls(0).RenderControl(__w)
-            Me.WriteUTF8ResourceString(__w, 17617, 938, True)
+            Me.WriteUTF8ResourceString(__w, 3185, 54, True)
             parameterContainer.Controls(1).RenderControl(__w)
             __w.Write(vbCrLf & "            ")
             parameterContainer.Controls(2).RenderControl(__w)
@@ -158,7 +158,7 @@ Namespace ASP
             ' The iframe container stays hidden at a fixed 700x600 size.
             __w.Write(vbCrLf & "        </div>" & vbCrLf & "        <div id=""CallingRelationdiv"" style=""display: none"">" & vbCrLf & "            <iframe id=""CallingRelation"" style=""width: 700px; height: 600px; border: 0px; display: none"">" & vbCrLf & "            </iframe>" & vbCrLf & "        </div>" & vbCrLf & "        ")
             parameterContainer.Controls(5).RenderControl(__w)
-            Me.WriteUTF8ResourceString(__w, 18555, 331, True)
+            Me.WriteUTF8ResourceString(__w, 3239, 21, True)
         End Sub
 
         <System.Diagnostics.DebuggerNonUserCode()>
