@@ -107,22 +107,13 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCode()>
         Private Sub __BuildControlTree(ByVal __ctrl As dialysis_dialysissummary_aspx)
             Me.InitializeCulture()
-            Dim spn As HtmlGenericControl = Me.__BuildControlspnDate()
-            Dim divDates As HtmlGenericControl
-            Dim hidFDate, hidTDate, hidSlNo As HtmlInputHidden
-            Dim divHead As HtmlGenericControl
             Dim parser As IParserAccessor = __ctrl
-            parser.AddParsedSubObject(spn)
-            divDates = Me.__BuildControldivViewDialysisDates()
-            parser.AddParsedSubObject(divDates)
-            hidFDate = Me.__BuildControlhidDialysisFDate()
-            parser.AddParsedSubObject(hidFDate)
-            hidTDate = Me.__BuildControlhidDialysisTDate()
-            parser.AddParsedSubObject(hidTDate)
-            hidSlNo = Me.__BuildControlhidDialysisSlNo()
-            parser.AddParsedSubObject(hidSlNo)
-            divHead = Me.__BuildControldivToolHead()
-            parser.AddParsedSubObject(divHead)
+            parser.AddParsedSubObject(Me.__BuildControlspnDate())
+            parser.AddParsedSubObject(Me.__BuildControldivViewDialysisDates())
+            parser.AddParsedSubObject(Me.__BuildControlhidDialysisFDate())
+            parser.AddParsedSubObject(Me.__BuildControlhidDialysisTDate())
+            parser.AddParsedSubObject(Me.__BuildControlhidDialysisSlNo())
+            parser.AddParsedSubObject(Me.__BuildControldivToolHead())
             __ctrl.SetRenderMethodDelegate(New RenderMethod(AddressOf Me.__Render__control1))
         End Sub
 
