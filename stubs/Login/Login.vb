@@ -1,6 +1,5 @@
 ' Stand-in for the larger program's sign-in page, which is not part of this site: it signs every
 ' visitor in as the user "stand-in" and sends the browser back to ReturnUrl.
-Imports System.Web
 Imports System.Web.SessionState
 
 Namespace ASP
